@@ -10,7 +10,7 @@ export MONO_IOMAP=all PATH="$PWD/stubs:$PATH"
 log=$(mktemp)
 status=0
 for assembly in tests/*/bin/Debug/net48/*.Tests.dll; do
-  mono "$runner" "$assembly" -parallel none 2>&1 | tee -a "$log" || status=1
+  mono "$runner" "$assembly" -parallel none -noshadow 2>&1 | tee -a "$log" || status=1
 done
 awk -F'[:,] *' '/Total: /{for(i=1;i<NF;i++){if($i~/Total$/)t+=$(i+1);if($i=="Errors"||$i=="Failed")f+=$(i+1);if($i=="Skipped")s+=$(i+1)}}
   END{printf "tests: %d passed, %d failed, %d skipped\n", t-f-s, f, s}' "$log"

@@ -718,7 +718,7 @@ StartQBConnErrHandler:
     End Function
 
     Public Sub OpenFileInNotepad(ByVal filePath As String)
-        System.Diagnostics.Process.Start("notepad.exe", filePath)
+        System.Diagnostics.Process.Start("notepad.exe", """" & filePath & """")
     End Sub
 
     ''' <summary>
@@ -1722,7 +1722,8 @@ GetTxnNoErrHandler:
     ''' <summary>
     ''' Maps report TxnType names to qbXML object prefixes. For example, "Bill Pmt -Check" gives
     ''' "BillPaymentCheck" and "Stmt Charge" gives "Charge". Anything else returns "Not Supported "
-    ''' plus the name, which FixLinks detects with InStr.
+    ''' plus the name, which FixLinks detects with InStr. "Discount" stays "Discount", which FixLinks
+    ''' resolves to the discounted transaction's type through a TransactionQuery.
     ''' </summary>
     Private Function ProcessTxnType(ByVal strTxnType As String) As String
 
@@ -1743,6 +1744,7 @@ GetTxnNoErrHandler:
             Case "Credit Card Credit" : ProcessTxnType = "CreditCardCredit"
             Case "Deposit" : ProcessTxnType = "Deposit"
             Case "Check" : ProcessTxnType = "Check"
+            Case "Discount" : ProcessTxnType = "Discount"
             Case Else
                 ProcessTxnType = "Not Supported " + strTxnType
         End Select

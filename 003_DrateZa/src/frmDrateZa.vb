@@ -116,7 +116,7 @@ Friend Class frmDrateZa
         WorkingCache = DrateZa.DPS.Unprotect(arrayCache)
 
         ' for ease of coding later on
-        arrayLength = WorkingCache.Length - 1
+        arrayLength = If(WorkingCache Is Nothing, -1, WorkingCache.Length - 1)
 
         ' The loop limit is the shorter of the two arrays, so neither is indexed past its end.
         ' With 20 and 7 bytes, indices 0 to 6 are compared.
@@ -128,9 +128,9 @@ Friend Class frmDrateZa
         ' Create a flag and clear it
 LicenseFailed = False
 
-' Once LicenseFailed is set, nothing below clears it. Either a False return or any byte mismatch
-' marks the run as failed.
-If Not retVal Then
+' Once LicenseFailed is set, nothing below clears it. A False return, a cache that does not
+' decrypt or any byte mismatch marks the run as failed.
+If Not retVal Or WorkingCache Is Nothing Then
         LicenseFailed = True
 End If
 

@@ -32,3 +32,21 @@ Friend Module CompanyFiles
     End Sub
 
 End Module
+
+''' <summary>The tests that share the module's QuickBooks session and its log files run one at a time.</summary>
+<CollectionDefinition("QuickBooks session")>
+Public Class QuickBooksSession
+    Implements ICollectionFixture(Of LogFolder)
+End Class
+
+''' <summary>Removes the program's log folder after the tests, where it was not there before them.</summary>
+Public NotInheritable Class LogFolder
+    Implements IDisposable
+
+    Private ReadOnly folder As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "BralaTor")
+    Private ReadOnly existed As Boolean = Directory.Exists(folder)
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Not existed AndAlso Directory.Exists(folder) Then Directory.Delete(folder, True)
+    End Sub
+End Class

@@ -2,7 +2,7 @@ Imports System.Reflection
 
 ''' <summary>
 ''' The test's own hand on the program's modal windows: it closes each message box and list window
-''' that opens while it is alive, and keeps what they showed.
+''' that opens while it is alive, answering Yes where it asks, and keeps what they showed.
 ''' </summary>
 Friend NotInheritable Class Dialogs
     Implements IDisposable
@@ -19,7 +19,7 @@ Friend NotInheritable Class Dialogs
             Else
                 Lists.Add(window.Controls.OfType(Of ListBox)().Single().Items.Cast(Of Object)().Select(Function(item) item.ToString()).ToArray())
             End If
-            window.DialogResult = DialogResult.No
+            window.DialogResult = DialogResult.Yes
         Next
     End Sub
 
