@@ -25,6 +25,18 @@ Friend Module CompanyFiles
         Return fileName
     End Function
 
+    ''' <summary>
+    ''' Shows the form on the company file until frmDrateZa_Shown has run; a Dialogs made before it
+    ''' closes its messages.
+    ''' </summary>
+    Public Function ShowForm(ByVal companyFile As String) As frmDrateZa
+        Environment.SetEnvironmentVariable("QB_COMPANY_FILE", companyFile)
+        Dim form As New frmDrateZa
+        form.Show()
+        Dialogs.PumpUntil(Function() form.lblNationality.Text <> "")
+        Return form
+    End Function
+
     ''' <summary>Points the stand-in at the company file and opens the module's session on it.</summary>
     Public Sub OpenSession(ByVal companyFile As String)
         Environment.SetEnvironmentVariable("QB_COMPANY_FILE", companyFile)

@@ -41,14 +41,6 @@ Public Class RepairTests
         Return XDocument.Load(companyFile).Descendants("TxnID").Single(Function(id) id.Value = txnID).Parent
     End Function
 
-    Private Shared Function ShowForm(ByVal companyFile As String) As frmDrateZa
-        Environment.SetEnvironmentVariable("QB_COMPANY_FILE", companyFile)
-        Dim form As New frmDrateZa
-        form.Show()
-        Dialogs.PumpUntil(Function() form.lblNationality.Text <> "")
-        Return form
-    End Function
-
     <Fact>
     Public Sub OkWithoutARorAPAsksForOneAndRunsNothing()
         Dim company As String = CopySample()

@@ -5,18 +5,9 @@ Imports Program = DrateZa.DrateZa
 <Collection("QuickBooks session")>
 Public Class StartUpTests
 
-    ''' <summary>Shows the form on the company file, closing its messages, until frmDrateZa_Shown has run.</summary>
-    Private Shared Function ShowForm(ByVal companyFile As String, ByVal dialogs As Dialogs) As frmDrateZa
-        Environment.SetEnvironmentVariable("QB_COMPANY_FILE", companyFile)
-        Dim form As New frmDrateZa
-        form.Show()
-        Dialogs.PumpUntil(Function() form.lblNationality.Text <> "")
-        Return form
-    End Function
-
     <Fact>
     Public Sub StartUpOpensTheSessionAndWarnsOfTheClosingDateAndTheSampleFile()
-        Using dialogs As New Dialogs, form As frmDrateZa = ShowForm(CopySample(), dialogs)
+        Using dialogs As New Dialogs, form As frmDrateZa = ShowForm(CopySample())
             Assert.Equal("Running with US SDK(8.0) QuickBooks", form.lblNationality.Text)
             Assert.Equal(2, dialogs.Messages.Count)
             Assert.StartsWith("A closing date of 12/31/2025 has been detected", dialogs.Messages(0))
@@ -31,7 +22,7 @@ Public Class StartUpTests
     <InlineData("3.0", True, True, False, True)>
     Public Sub VersionGatesTurnOffWhatTheSessionCannotModify(ByVal version As String, ByVal fixAP As Boolean, ByVal fixAR As Boolean,
                                                            ByVal receipts As Boolean, ByVal nonPosting As Boolean)
-        Using dialogs As New Dialogs, form As frmDrateZa = ShowForm(WriteCompany({"1.0", version}), dialogs)
+        Using dialogs As New Dialogs, form As frmDrateZa = ShowForm(WriteCompany({"1.0", version}))
             Assert.Equal({fixAP, fixAR, receipts, nonPosting},
                          {form.checkFixAP.Enabled, form.checkFixAR.Enabled, form.checkReceipts.Enabled, form.checkNonPosting.Enabled})
             Dim expected As New List(Of String)
@@ -43,7 +34,7 @@ Public Class StartUpTests
 
     <Fact>
     Public Sub UseReportsTurnsTheDatePickersOffAndOnAndClearFormClearsTheForm()
-        Using dialogs As New Dialogs, form As frmDrateZa = ShowForm(WriteCompany({"8.0"}), dialogs)
+        Using dialogs As New Dialogs, form As frmDrateZa = ShowForm(WriteCompany({"8.0"}))
             form.chkReports.Checked = True
             Assert.False(form.StartDateCtrl.Enabled Or form.EndDateCtrl.Enabled)
             form.chkReports.Checked = False
