@@ -502,8 +502,9 @@ StartQBConnErrHandler:
             dc = DateDiff("d", sdt, edt) + 1
             pBar.Minimum = 1
             ' A single day gets four steps, one after each group of types below. Longer ranges
-            ' advance one step per day.
-            If dc = 1 Then
+            ' advance one step per day. An end date before the start date gives an empty range,
+            ' which keeps the four steps so that the bar's Value stays in range.
+            If dc <= 1 Then
                 pBar.Maximum = 4
             Else
                 pBar.Maximum = dc
@@ -520,7 +521,8 @@ StartQBConnErrHandler:
                 If fixAP Then
                     Dim strBillList As New Collection()
                     ' Each type is queried once for the day. The same collection is then moved to
-                    ' the next day and back, so every transaction dated sdt ends on sdt again.
+                    ' the next day and back, so every transaction dated sdt ends on sdt again; one
+                    ' that a Mod fails for goes to the error log.
                     strXMLResponse = TxnQuery(strNationality, "BillQueryRq", sdt)
                     ParseQueryResponse(strXMLResponse, "BillRet", strBillList)
                     ChangeTxnDateList(strNationality, "Bill", sdt.AddDays(1), strBillList)
@@ -1676,8 +1678,8 @@ GetTxnNoErrHandler:
     End Function
 
     ''' <summary>
-    ''' Moves every transaction in txnList to newDate. A failure does not stop the loop; the result
-    ''' is False if any Mod failed.
+    ''' Moves every transaction in txnList to newDate. A failure does not stop the loop: the
+    ''' transaction goes to the error log, and the result is False if any Mod failed.
     ''' </summary>
     Private Function ChangeTxnDateList(ByVal strNationality As String, ByRef txnType As String, ByRef newDate As DateTime, ByRef txnList As Collection) As Boolean
 
@@ -1698,6 +1700,7 @@ GetTxnNoErrHandler:
             ' list with its old sequence, so the move back is sent against the record as it was.
             If Not ChangeTxnDate(strNationality, txnType, newDate, trans, errorMsg) Then
                 bResult = False
+                LogException(New transaction With {.txnType = txnType, .txnDate = newDate}, "Error changing date to the date above. TxnID : " & trans.txnID & " : " & errorMsg)
             End If
             ' Keyed by txnID. The same transaction ID appearing twice in txnList raises an error
             ' here.

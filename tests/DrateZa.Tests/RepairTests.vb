@@ -112,6 +112,7 @@ Public Class RepairTests
             Program.FixLinks(Program.GetNationality(), False, #3/5/2026#, #3/7/2026#, True, True, True, True, New ProgressBar, New Label, False)
 
             Assert.Contains("Processing Complete!", dialogs.Messages)
+            Program.FixLinks(Program.GetNationality(), False, #3/7/2026#, #3/5/2026#, True, True, True, True, New ProgressBar, New Label, False)
         End Using
 
         Dim original As XDocument = XDocument.Load(CopySample())
@@ -191,14 +192,27 @@ Public Class RepairTests
     End Sub
 
     <Fact>
-    Public Sub AModWithAStaleEditSequenceFailsAndChangesNothing()
+    Public Sub AModWithAStaleEditSequenceFailsChangesNothingAndInRangeModeGoesToTheErrorLog()
         Dim company As String = CopySample()
+        Dim notepad As String = RecordNotepad()
         OpenSession(company)
-        Dim args As Object() = {"US", "Invoice", #3/6/2026#, New Program.txnInfo With {.txnID = "TXN-INV-1002", .editSeq = "999"}, ""}
+        DeleteLogs()
+        Dim stale As New Program.txnInfo With {.txnID = "TXN-INV-1002", .editSeq = "999"}
+        Dim args As Object() = {"US", "Invoice", #3/6/2026#, stale, ""}
 
         Assert.False(CBool(CallPrivate("ChangeTxnDate", args)))
         Assert.Contains("out-of-date", CStr(args(4)))
         Assert.Equal({"1010", "2026-03-05"}, {Record(company, "TXN-INV-1002").<EditSequence>.Value, Record(company, "TXN-INV-1002").<TxnDate>.Value})
+
+        Using dialogs As New Dialogs
+            Assert.False(CBool(CallPrivate("ChangeTxnDateList", "US", "Invoice", #3/6/2026#, New Collection From {stale})))
+            ' A run over a day without transactions closes the error log and offers it.
+            Program.FixLinks(Program.GetNationality(), False, #1/1/2020#, #1/1/2020#, True, False, False, False, New ProgressBar, New Label, False)
+
+            Assert.StartsWith("Some possibly damaged transactions could not be processed.", dialogs.Messages.Last())
+        End Using
+        Assert.Contains("TxnID : TXN-INV-1002 : The provided edit sequence ""999"" is out-of-date.", File.ReadAllText(Log("ErrorLogPath")))
+        Assert.Equal({Log("ErrorLogPath")}, Opened(notepad, 1))
     End Sub
 
 End Class
