@@ -18,7 +18,7 @@ Module DrateZa
     Private TxnLogPath As String = getDataPath() & "\updated transactions " & DateTime.Now.ToString("MM-dd-yy-hh-mm-ss") & ".txt"
     ''' <summary>
     ''' The streams open on the first entry written and are closed at the end of FixLinks. The flags
-    ''' record whether anything was logged.
+    ''' record whether anything was logged since, and are cleared once FixLinks has offered the log.
     ''' </summary>
     Private TxnLog As FileStream = Nothing
     Private TxnLogOut As StreamWriter = Nothing
@@ -692,6 +692,7 @@ StartQBConnErrHandler:
             MsgBox(String.Format("Some possibly damaged transactions could not be processed. " & _
                                   "Please examine the error log '{0}' for more details", ErrorLogPath))
             OpenFileInNotepad(ErrorLogPath)
+            bErrorsLogged = False
 
         End If
 
@@ -710,6 +711,7 @@ StartQBConnErrHandler:
             If MsgBox("Do you wish to view the list of transactions that were updated?", MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 OpenFileInNotepad(TxnLogPath)
             End If
+            bTxnsLogged = False
 
         End If
 
@@ -760,6 +762,7 @@ StartQBConnErrHandler:
         f.Controls.Add(lb)
         f.Activate()
         f.ShowDialog()
+        f.Dispose()
 
     End Function
 
@@ -971,9 +974,10 @@ StartQBConnErrHandler:
 
         xmlNodeList = xmlDoc.getElementsByTagName("GeneralDetailReportQueryRs")
 
-        ' Expects a GeneralDetailReportQueryRs element in the response. item(0) is Nothing
-        ' otherwise, and reading its attributes fails.
+        ' A response without a GeneralDetailReportQueryRs element is the error text of
+        ' GeneralDetailReport, which has shown it already; txnList is left as the caller passed it.
         xmlNode = xmlNodeList.item(0)
+        If xmlNode Is Nothing Then Exit Function
         xmlNodeMap = xmlNode.attributes
 
         ' On a non-zero status the error is shown and txnList is left as the caller passed it.
@@ -1238,8 +1242,8 @@ StartQBConnErrHandler:
         Dim strXMLRequest As String = qbXMLAddProlog(xmlRoot.xml)
 
         Dim strResponse As String
-        strResponse = qbXMLCOM.ProcessRequest(strTicket, strXMLRequest)
         On Error GoTo GeneralDetailReportErrHandler
+        strResponse = qbXMLCOM.ProcessRequest(strTicket, strXMLRequest)
         GeneralDetailReport = strResponse
 
         Exit Function
@@ -1479,10 +1483,8 @@ GeneralDetailReportErrHandler:
         Dim strqbXML As String = qbXMLAddProlog(qbxmlroot.xml)
 
         Dim strResponse As String
-        strResponse = qbXMLCOM.ProcessRequest(strTicket, strqbXML)
-
-
         On Error GoTo GetTxnNoErrHandler
+        strResponse = qbXMLCOM.ProcessRequest(strTicket, strqbXML)
 
         TxnQuery = strResponse
 
@@ -1541,10 +1543,8 @@ GetTxnNoErrHandler:
         Dim strqbXML As String = qbXMLAddProlog(qbxmlroot.xml)
 
         Dim strResponse As String
-        strResponse = qbXMLCOM.ProcessRequest(strTicket, strqbXML)
-
-
         On Error GoTo GetTxnNoErrHandler
+        strResponse = qbXMLCOM.ProcessRequest(strTicket, strqbXML)
 
         TxnQuery = strResponse
         Exit Function
@@ -1726,7 +1726,8 @@ GetTxnNoErrHandler:
     ''' Maps report TxnType names to qbXML object prefixes. For example, "Bill Pmt -Check" gives
     ''' "BillPaymentCheck" and "Stmt Charge" gives "Charge". Anything else returns "Not Supported "
     ''' plus the name, which FixLinks detects with InStr. "Discount" stays "Discount", which FixLinks
-    ''' resolves to the discounted transaction's type through a TransactionQuery.
+    ''' resolves to the discounted transaction's type through a TransactionQuery. That query gives
+    ''' qbXML type names, such as "ReceivePayment", which are prefixes already and stay as they are.
     ''' </summary>
     Private Function ProcessTxnType(ByVal strTxnType As String) As String
 
@@ -1748,6 +1749,8 @@ GetTxnNoErrHandler:
             Case "Deposit" : ProcessTxnType = "Deposit"
             Case "Check" : ProcessTxnType = "Check"
             Case "Discount" : ProcessTxnType = "Discount"
+            Case "ReceivePayment", "JournalEntry", "BillPaymentCheck", "ItemReceipt", "CreditMemo", "VendorCredit", _
+                 "SalesOrder", "PurchaseOrder", "SalesReceipt", "Charge", "CreditCardCharge", "CreditCardCredit" : ProcessTxnType = strTxnType
             Case Else
                 ProcessTxnType = "Not Supported " + strTxnType
         End Select
