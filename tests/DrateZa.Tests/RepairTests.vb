@@ -112,6 +112,7 @@ Public Class RepairTests
             Program.FixLinks(Program.GetNationality(), False, #3/5/2026#, #3/7/2026#, True, True, True, True, New ProgressBar, New Label, False)
 
             Assert.Contains("Processing Complete!", dialogs.Messages)
+            ' An end date before the start date is an empty range: it runs, and nothing moves.
             Program.FixLinks(Program.GetNationality(), False, #3/7/2026#, #3/5/2026#, True, True, True, True, New ProgressBar, New Label, False)
         End Using
 
