@@ -1,5 +1,5 @@
 ' Stand-in for the MSXML DOM (MSXML2, a Windows COM component that cannot be had here): a small
-' working replacement over System.Xml, holding only the members that 001_Migrate and 003_DrateZa call.
+' working replacement over System.Xml, holding only the members that Migrate and DrateZa call.
 Imports System.IO
 Imports System.Runtime.InteropServices
 Imports System.Xml
