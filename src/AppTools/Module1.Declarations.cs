@@ -32,7 +32,7 @@ internal static uint fd;
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe bool re();
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe bool rf();
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void rh();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void rv(c.LanguageSupport* p0);
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void rv(CrtImplementationDetails.LanguageSupport* p0);
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void ry();
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void sk(object p0);
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe object sl();
@@ -94,9 +94,6 @@ internal struct CTypeLibCache { }
 internal struct CWinApp { }
 internal struct CWinThread { }
 internal struct CWnd { }
-internal struct ComPointerWrapperA { }
-internal struct ComPointerWrapperB { }
-internal struct ComPointerWrapperC { }
 internal struct DLGTEMPLATE { }
 internal struct DocumentWrapper { }
 internal struct ElementWrapper { }
@@ -121,7 +118,10 @@ internal struct ITypeLib { }
 internal struct IUnknown { }
 internal struct InstructionWrapper { }
 internal struct ManualRegistration { }
+internal struct NamedNodeMapWrapper { }
 internal struct NativeHandleBlock { }
+internal struct NodeListWrapper { }
+internal struct NodeWrapper { }
 internal struct PostDllMain { }
 internal struct PostRawDllMain { }
 internal struct _AFX_OCC_DIALOG_INFO { }
@@ -168,7 +168,7 @@ internal enum __enative_startup_state
     __uninitialized
 }
 
-namespace c
+namespace CrtImplementationDetails
 {
     internal struct LanguageSupport { }
 

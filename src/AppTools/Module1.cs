@@ -15,17 +15,17 @@ using System.Security;
 [FixedAddressValueType]
 internal static int exitSignaled;
 [FixedAddressValueType]
-internal static c.Progress.State progressStateA;
+internal static CrtImplementationDetails.Progress.State progressStateA;
 [FixedAddressValueType]
 internal static bool isStarted;
 [FixedAddressValueType]
-internal static c.Progress.State progressStateB;
+internal static CrtImplementationDetails.Progress.State progressStateB;
 [FixedAddressValueType]
 internal static int isRunning;
 [FixedAddressValueType]
-internal static c.Progress.State progressStateC;
+internal static CrtImplementationDetails.Progress.State progressStateC;
 [FixedAddressValueType]
-internal static c.Progress.State progressStateD;
+internal static CrtImplementationDetails.Progress.State progressStateD;
 [FixedAddressValueType]
 internal static uint __exit_list_size_app_domain;
 
@@ -2313,29 +2313,29 @@ internal static int initCount;
 
     internal static void ResetProgressStateC()
     {
-        progressStateC = c.Progress.State.Uninitialized;
+        progressStateC = CrtImplementationDetails.Progress.State.Uninitialized;
     }
 
     internal static void ResetProgressStateB()
     {
-        progressStateB = c.Progress.State.Uninitialized;
+        progressStateB = CrtImplementationDetails.Progress.State.Uninitialized;
     }
 
     internal static void ResetProgressStateD()
     {
-        progressStateD = c.Progress.State.Uninitialized;
+        progressStateD = CrtImplementationDetails.Progress.State.Uninitialized;
     }
 
     internal static void ResetProgressStateA()
     {
-        progressStateA = c.Progress.State.Uninitialized;
+        progressStateA = CrtImplementationDetails.Progress.State.Uninitialized;
     }
 
     /// <summary>
     /// The message is set before the stage runs, so a failure during that stage is reported with
     /// text naming it.
     /// </summary>
-    internal static unsafe void InitializeDefaultAppDomain(c.LanguageSupport* language)
+    internal static unsafe void InitializeDefaultAppDomain(CrtImplementationDetails.LanguageSupport* language)
     {
         SetHandleTarget((NativeHandleBlock*)language, "The C++ module failed to load while attempting to initialize the default appdomain.\n");
         rh();
@@ -2345,7 +2345,7 @@ internal static int initCount;
     /// DomainUnload is handed to aad after the failure message for this stage is set.
     /// </summary>
     [DebuggerStepThrough]
-    internal static unsafe void RegisterUnloadEvents(c.LanguageSupport* language)
+    internal static unsafe void RegisterUnloadEvents(CrtImplementationDetails.LanguageSupport* language)
     {
         SetHandleTarget((NativeHandleBlock*)language, "The C++ module failed to load during registration for the unload events.\n");
         aad(DomainUnload);
@@ -2403,7 +2403,7 @@ internal static int initCount;
     /// </summary>
     [DebuggerStepThrough]
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
-    internal static unsafe void Cleanup(c.LanguageSupport* language, Exception innerException)
+    internal static unsafe void Cleanup(CrtImplementationDetails.LanguageSupport* language, Exception innerException)
     {
         try
         {
@@ -2422,7 +2422,7 @@ internal static int initCount;
 
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
     [DebuggerStepThrough]
-    internal static unsafe void Initialize(c.LanguageSupport* language)
+    internal static unsafe void Initialize(CrtImplementationDetails.LanguageSupport* language)
     {
         // flag records whether the increment happened, so Cleanup decrements only what was
         // actually incremented.
@@ -2458,13 +2458,13 @@ internal static int initCount;
         }
     }
 
-    internal static unsafe c.LanguageSupport* LanguageSupportConstruct(c.LanguageSupport* language)
+    internal static unsafe CrtImplementationDetails.LanguageSupport* LanguageSupportConstruct(CrtImplementationDetails.LanguageSupport* language)
     {
         AllocateHandle((NativeHandleBlock*)language);
         return language;
     }
 
-    internal static unsafe void LanguageSupportDestruct(c.LanguageSupport* language)
+    internal static unsafe void LanguageSupportDestruct(CrtImplementationDetails.LanguageSupport* language)
     {
         FreeHandle((NativeHandleBlock*)language);
     }
@@ -2657,7 +2657,7 @@ internal static int initCount;
     [DebuggerStepThrough]
     internal static ModuleHandle GetThisModuleHandle()
     {
-        return typeof(c.ThisModule).Module.ModuleHandle;
+        return typeof(CrtImplementationDetails.ThisModule).Module.ModuleHandle;
     }
 
     /// <summary>
@@ -3414,7 +3414,7 @@ internal static int initCount;
     /// Checked accessor. An empty wrapper raises -2147467261 (E_POINTER) through _com_issue_error,
     /// so callers never receive null.
     /// </summary>
-    internal static unsafe MSXML.IXMLDOMNode* GetNodeInterface(ComPointerWrapperA* __that)
+    internal static unsafe MSXML.IXMLDOMNode* GetNodeInterface(NodeWrapper* __that)
     {
         var num = *(int*)__that;
         if (num == 0)
@@ -3426,7 +3426,7 @@ internal static int initCount;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool HasNodeInterface(ComPointerWrapperA* __that)
+    internal static unsafe bool HasNodeInterface(NodeWrapper* __that)
     {
         int num;
         if (*(int*)__that == 0)
@@ -3444,7 +3444,7 @@ internal static int initCount;
     /// <summary>
     /// Same rule as GetNodeInterface: an empty wrapper raises E_POINTER instead of returning null.
     /// </summary>
-    internal static unsafe MSXML.IXMLDOMNodeList* GetNodeListInterface(ComPointerWrapperB* __that)
+    internal static unsafe MSXML.IXMLDOMNodeList* GetNodeListInterface(NodeListWrapper* __that)
     {
         var num = *(int*)__that;
         if (num == 0)
@@ -3456,7 +3456,7 @@ internal static int initCount;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
-    internal static unsafe bool HasNodeListInterface(ComPointerWrapperB* __that)
+    internal static unsafe bool HasNodeListInterface(NodeListWrapper* __that)
     {
         int num;
         if (*(int*)__that == 0)
@@ -3474,7 +3474,7 @@ internal static int initCount;
     /// <summary>
     /// Same rule as GetNodeInterface: an empty wrapper raises E_POINTER instead of returning null.
     /// </summary>
-    internal static unsafe MSXML.IXMLDOMNamedNodeMap* GetNamedNodeMapInterface(ComPointerWrapperC* __that)
+    internal static unsafe MSXML.IXMLDOMNamedNodeMap* GetNamedNodeMapInterface(NamedNodeMapWrapper* __that)
     {
         var num = *(int*)__that;
         if (num == 0)
