@@ -15,36 +15,36 @@ internal static uint __native_vcclrit_reason;
 [FixedAddressValueType]
 internal static __enative_startup_state __native_startup_state;
 [FixedAddressValueType]
-internal static bool et;
+internal static bool initializedPerProcess;
 [FixedAddressValueType]
-internal static bool ev;
+internal static bool initializedNative;
 [FixedAddressValueType]
-internal static bool ez;
+internal static bool initializedNativeFromCctor;
 [FixedAddressValueType]
-internal static int ew;
+internal static int domainCount;
 [FixedAddressValueType]
-internal static unsafe delegate*<void>* fe;
+internal static unsafe delegate*<void>* __onexitbegin_m;
 [FixedAddressValueType]
-internal static unsafe delegate*<void>* ff;
+internal static unsafe delegate*<void>* __onexitend_m;
 [FixedAddressValueType]
-internal static uint fd;
+internal static uint __exit_list_size;
 
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe bool re();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe bool rf();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void rh();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void rv(CrtImplementationDetails.LanguageSupport* p0);
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void ry();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void sk(object p0);
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe object sl();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void sm();
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe bool HasPerProcess();
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe bool HasNative();
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void DefaultDomainInitialize();
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void RunInitializationStages(CrtImplementationDetails.LanguageSupport* p0);
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void DefaultDomainUninitialize();
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void SetLockObject(object p0);
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe object GetLockObject();
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void ClearLockObject();
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe int _atexit_m(delegate*<void> p0);
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void _app_exit_callback();
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void _exit_callback();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe AFX_MSGMAP* tr();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe AFX_MSGMAP* ux();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe AFX_MSGMAP* vk();
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe AFX_MSGMAP* GetDelayMessageBoxThisMessageMap();
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe AFX_MSGMAP* GetRegistrationMethodThisMessageMap();
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe AFX_MSGMAP* GetManualRegistrationThisMessageMap();
     [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe void xt();
-    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe int zh(BstrHandle* p0, BstrHandle* p1);
+    [MethodImpl(MethodImplOptions.Unmanaged | MethodImplOptions.PreserveSig)] [SuppressUnmanagedCodeSecurity] public static extern unsafe int BstrCompare(BstrHandle* p0, BstrHandle* p1);
 
     // External Thunk for SetTimer
     [DllImport("user32.dll", CallingConvention = CallingConvention.StdCall, SetLastError = true)]

@@ -2284,7 +2284,7 @@ internal static int initCount;
     internal static bool ShouldRunNativeInitialization()
     {
         int num;
-        if ((re() && !et) || (rf() && !ev && __native_startup_state == __enative_startup_state.__uninitialized))
+        if ((HasPerProcess() && !initializedPerProcess) || (HasNative() && !initializedNative && __native_startup_state == __enative_startup_state.__uninitialized))
         {
             num = 1;
         }
@@ -2338,7 +2338,7 @@ internal static int initCount;
     internal static unsafe void InitializeDefaultAppDomain(CrtImplementationDetails.LanguageSupport* language)
     {
         SetHandleTarget((NativeHandleBlock*)language, "The C++ module failed to load while attempting to initialize the default appdomain.\n");
-        rh();
+        DefaultDomainInitialize();
     }
 
     /// <summary>
@@ -2358,21 +2358,21 @@ internal static int initCount;
 
     /// <summary>
     /// Puts the module back into its uninitialized state so that startup can run again. The C
-    /// runtime is shut down with _cexit only when ez is set, and ez is then cleared. Always returns
-    /// 0.
+    /// runtime is shut down with _cexit only when initializedNativeFromCctor is set, and that flag
+    /// is then cleared. Always returns 0.
     /// </summary>
     internal static unsafe int UninitializeDefaultDomain(void* cookie)
     {
         _exit_callback();
-        et = false;
-        if (ez)
+        initializedPerProcess = false;
+        if (initializedNativeFromCctor)
         {
             _cexit();
             __native_startup_state = __enative_startup_state.__uninitialized;
-            ez = false;
+            initializedNativeFromCctor = false;
         }
 
-        ev = false;
+        initializedNative = false;
         return 0;
     }
 
@@ -2386,13 +2386,13 @@ internal static int initCount;
     {
         if (isRunning != 0 && Interlocked.Exchange(ref exitSignaled, 1) == 0)
         {
-            // ew is decremented before the exit callbacks run. ry runs only after them, and only
-            // in the call that took the count to zero.
-            var flag = Interlocked.Decrement(ref ew) == 0;
+            // domainCount is decremented before the exit callbacks run. DefaultDomainUninitialize
+            // runs only after them, and only in the call that took the count to zero.
+            var lastDomain = Interlocked.Decrement(ref domainCount) == 0;
             _app_exit_callback();
-            if (flag)
+            if (lastDomain)
             {
-                ry();
+                DefaultDomainUninitialize();
             }
         }
     }
@@ -2407,11 +2407,11 @@ internal static int initCount;
     {
         try
         {
-            var flag = Interlocked.Decrement(ref ew) == 0;
+            var lastDomain = Interlocked.Decrement(ref domainCount) == 0;
             RunAppExitCallbacks();
-            if (flag)
+            if (lastDomain)
             {
-                ry();
+                DefaultDomainUninitialize();
             }
         }
         catch (Exception ex)
@@ -2439,11 +2439,11 @@ internal static int initCount;
             }
             finally
             {
-                Interlocked.Increment(ref ew);
+                Interlocked.Increment(ref domainCount);
                 flag = true;
             }
 
-            rv(language);
+            RunInitializationStages(language);
         }
         catch (Exception innerException)
         {
@@ -2533,7 +2533,7 @@ internal static int initCount;
     internal static bool HasLock()
     {
         int num;
-        if (sl() == null)
+        if (GetLockObject() == null)
         {
             num = 0;
         }
@@ -2547,8 +2547,8 @@ internal static int initCount;
 
     /// <summary>
     /// Creates the lock object only once, then counts callers; the first call leaves initCount at
-    /// 1. Each call must be matched by one ReleaseLock, which calls sm when the count falls back to
-    /// 0.
+    /// 1. Each call must be matched by one ReleaseLock, which calls ClearLockObject when the count
+    /// falls back to 0.
     /// </summary>
     [DebuggerStepThrough]
     internal static unsafe void EnsureLockObject()
@@ -2557,7 +2557,7 @@ internal static int initCount;
         {
             var obj = new object();
             managedHandle = null;
-            sk(obj);
+            SetLockObject(obj);
             initCount = 0;
         }
 
@@ -2575,7 +2575,7 @@ internal static int initCount;
         var result = false;
         if (HasLock())
         {
-            Monitor.Enter(sl());
+            Monitor.Enter(GetLockObject());
             result = true;
         }
 
@@ -2589,7 +2589,7 @@ internal static int initCount;
         var result = false;
         if (HasLock())
         {
-            Monitor.Exit(sl());
+            Monitor.Exit(GetLockObject());
             result = true;
         }
 
@@ -2610,7 +2610,7 @@ internal static int initCount;
         initCount--;
         if (initCount == 0)
         {
-            sm();
+            ClearLockObject();
         }
     }
 
@@ -2627,9 +2627,9 @@ internal static int initCount;
         if (InitializeLock() == flag)
         {
             var intPtr = Marshal.AllocHGlobal(128);
-            fe = (delegate*<void>*)_encode_pointer((void*)(nint)intPtr);
-            ff = fe;
-            fd = 32u;
+            __onexitbegin_m = (delegate*<void>*)_encode_pointer((void*)(nint)intPtr);
+            __onexitend_m = __onexitbegin_m;
+            __exit_list_size = 32u;
             result = 1;
         }
 
@@ -2824,7 +2824,7 @@ internal static int initCount;
 
     internal static unsafe AFX_MSGMAP* GetDelayMessageBoxMessageMap(CDelayMessageBox2* @this)
     {
-        return tr();
+        return GetDelayMessageBoxThisMessageMap();
     }
 
     /// <summary>
@@ -2952,7 +2952,7 @@ internal static int initCount;
 
     internal static unsafe AFX_MSGMAP* GetRegistrationMethodMessageMap(GetRegistrationMethod* @this)
     {
-        return ux();
+        return GetRegistrationMethodThisMessageMap();
     }
 
     internal static unsafe CRuntimeClass* GetManualRegistrationBaseClass()
@@ -2973,7 +2973,7 @@ internal static int initCount;
 
     internal static unsafe AFX_MSGMAP* GetManualRegistrationMessageMap(ManualRegistration* @this)
     {
-        return vk();
+        return GetManualRegistrationThisMessageMap();
     }
 
     internal static unsafe CRuntimeClass* GetBrowserBaseClass()
@@ -3648,8 +3648,8 @@ internal static int initCount;
     internal static unsafe bool BstrEquals(BstrHandle* __that, BstrHandle* str)
     {
         int num;
-        // True only when zh returns 0.
-        if (zh(__that, str) == 0)
+        // True only when BstrCompare returns 0.
+        if (BstrCompare(__that, str) == 0)
         {
             num = 1;
         }
