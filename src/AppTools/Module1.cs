@@ -76,16 +76,16 @@ internal static int initCount;
 
 
     // External Thunk for aaa
-    [DllImport("msvcr90.dll", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
+    [DllImport("msvcr90.dll", EntryPoint = "aaa", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern void aaa(string p0, Exception p1);
+    public static extern void ThrowModuleLoadException(string p0, Exception p1);
 
     // External Thunk for aaa
-    [DllImport("msvcr90.dll", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
+    [DllImport("msvcr90.dll", EntryPoint = "aaa", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern void aaa(string p0);
+    public static extern void ThrowModuleLoadException(string p0);
 
     // External Thunk for aab
     [DllImport("msvcr90.dll", EntryPoint = "aab", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
@@ -95,17 +95,17 @@ internal static int initCount;
 
 
     // External Thunk for aac
-    [DllImport("msvcr90.dll", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
+    [DllImport("msvcr90.dll", EntryPoint = "aac", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern void aac(Exception p0, Exception p1);
+    public static extern void ThrowModuleLoadExceptionHandlerException(Exception p0, Exception p1);
 
 
     // External Thunk for aad
-    [DllImport("msvcr90.dll", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
+    [DllImport("msvcr90.dll", EntryPoint = "aad", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern void aad(EventHandler p0);
+    public static extern void AddDomainUnloadHandler(EventHandler p0);
 
 
     // External Thunk for _cexit
@@ -476,10 +476,10 @@ internal static int initCount;
 
 
     // External Thunk for abz
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "abz", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe sbyte* abz(Interop.AtlStringBuffer* p0);
+    public static extern unsafe sbyte* GetStringPointer(Interop.AtlStringBuffer* p0);
 
 
     // External Thunk for MessageBoxA
@@ -525,17 +525,17 @@ internal static int initCount;
 
 
     // External Thunk for acd
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "acd", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe int acd(CWinApp* p0);
+    public static extern unsafe int CWinAppInitInstance(CWinApp* p0);
 
 
     // External Thunk for ace
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "ace", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe void ace(CWinApp* p0);
+    public static extern unsafe void CWinAppDestruct(CWinApp* p0);
 
 
     // External Thunk for acf
@@ -553,10 +553,10 @@ internal static int initCount;
 
 
     // External Thunk for ach
-    [DllImport("msvcr90.dll", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
+    [DllImport("msvcr90.dll", EntryPoint = "ach", CallingConvention = CallingConvention.Cdecl, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe void ach(void* p0);
+    public static extern unsafe void DeleteArray(void* p0);
 
 
     // External Thunk for delete
@@ -973,10 +973,10 @@ internal static int initCount;
 
 
     // External Thunk for aen
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "aen", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe int aen(CWnd* p0, uint p1, uint p2, int p3);
+    public static extern unsafe int CWndWindowProc(CWnd* p0, uint p1, uint p2, int p3);
 
 
     // External Thunk for abx
@@ -1014,10 +1014,10 @@ internal static int initCount;
 
 
     // External Thunk for aeq
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "aeq", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe void aeq(CWnd* p0, sbyte* p1);
+    public static extern unsafe void CWndSetWindowText(CWnd* p0, sbyte* p1);
 
 
     // External Thunk for aer
@@ -1028,17 +1028,17 @@ internal static int initCount;
 
 
     // External Thunk for aes
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "aes", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe CWnd* aes(CWnd* p0, int p1);
+    public static extern unsafe CWnd* CWndGetDlgItem(CWnd* p0, int p1);
 
 
     // External Thunk for aet
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "aet", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe int aet(CWnd* p0);
+    public static extern unsafe int CWndDefault(CWnd* p0);
 
 
     // External Thunk for AfxUnhookWindowCreate
@@ -1056,10 +1056,10 @@ internal static int initCount;
 
 
     // External Thunk for aev
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "aev", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe void aev(CWnd* p0);
+    public static extern unsafe void CWndDestruct(CWnd* p0);
 
 
     // External Thunk for aew
@@ -1146,10 +1146,10 @@ internal static int initCount;
 
 
     // External Thunk for um
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "um", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe int um(CDialog* p0, sbyte* p1, CWnd* p2);
+    public static extern unsafe int CDialogCreate(CDialog* p0, sbyte* p1, CWnd* p2);
 
 
     // External Thunk for afg
@@ -1195,10 +1195,10 @@ internal static int initCount;
 
 
     // External Thunk for afm
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "afm", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe int afm(CDialog* p0);
+    public static extern unsafe int CDialogOnInitDialog(CDialog* p0);
 
 
     // External Thunk for afn
@@ -1209,10 +1209,10 @@ internal static int initCount;
 
 
     // External Thunk for afo
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "afo", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe int afo(CWnd* p0, sbyte* p1, sbyte* p2, uint p3);
+    public static extern unsafe int CWndMessageBox(CWnd* p0, sbyte* p1, sbyte* p2, uint p3);
 
 
     // External Thunk for afp
@@ -1593,10 +1593,10 @@ internal static int initCount;
 
 
     // External Thunk for ahn
-    [DllImport("mfc90u.dll", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
+    [DllImport("mfc90u.dll", EntryPoint = "ahn", CallingConvention = CallingConvention.ThisCall, SetLastError = true)]
     [MethodImpl(MethodImplOptions.Unmanaged)]
     [SuppressUnmanagedCodeSecurity]
-    public static extern unsafe int ahn(CDHtmlDialog* p0);
+    public static extern unsafe int CDHtmlDialogOnInitDialog(CDHtmlDialog* p0);
 
 
     // External Thunk for aho
@@ -2342,13 +2342,14 @@ internal static int initCount;
     }
 
     /// <summary>
-    /// DomainUnload is handed to aad after the failure message for this stage is set.
+    /// DomainUnload is handed to AddDomainUnloadHandler after the failure message for this stage is
+    /// set.
     /// </summary>
     [DebuggerStepThrough]
     internal static unsafe void RegisterUnloadEvents(CrtImplementationDetails.LanguageSupport* language)
     {
         SetHandleTarget((NativeHandleBlock*)language, "The C++ module failed to load during registration for the unload events.\n");
-        aad(DomainUnload);
+        AddDomainUnloadHandler(DomainUnload);
     }
 
     internal static void RunAppExitCallbacks()
@@ -2399,7 +2400,8 @@ internal static int initCount;
 
     /// <summary>
     /// Undoes the increment made in Initialize. An exception thrown during this cleanup is passed
-    /// to aac together with the exception that triggered it, so neither is lost.
+    /// to ThrowModuleLoadExceptionHandlerException together with the exception that triggered it,
+    /// so neither is lost.
     /// </summary>
     [DebuggerStepThrough]
     [ReliabilityContract(Consistency.WillNotCorruptState, Cer.Success)]
@@ -2416,7 +2418,7 @@ internal static int initCount;
         }
         catch (Exception ex)
         {
-            aac(innerException, ex);
+            ThrowModuleLoadExceptionHandlerException(innerException, ex);
         }
     }
 
@@ -2454,7 +2456,7 @@ internal static int initCount;
 
             // Reports with the message from the most recent SetHandleTarget call, which names the
             // stage that failed.
-            aaa(GetHandleMessage((NativeHandleBlock*)language), innerException);
+            ThrowModuleLoadException(GetHandleMessage((NativeHandleBlock*)language), innerException);
         }
     }
 
@@ -2673,15 +2675,15 @@ internal static int initCount;
 
     internal static unsafe void DestroyApp(CAppToolsApp* @this)
     {
-        ace((CWinApp*)@this);
+        CWinAppDestruct((CWinApp*)@this);
     }
 
     /// <summary>
-    /// Ignores the result of acd and always returns 1.
+    /// Ignores the result of CWinAppInitInstance and always returns 1.
     /// </summary>
     internal static unsafe int InitInstance(CAppToolsApp* @this)
     {
-        acd((CWinApp*)@this);
+        CWinAppInitInstance((CWinApp*)@this);
         return 1;
     }
 
@@ -2819,7 +2821,7 @@ internal static int initCount;
 
     internal static unsafe void DelayMessageBoxDestruct(CDelayMessageBox2* @this)
     {
-        aev((CWnd*)@this);
+        CWndDestruct((CWnd*)@this);
     }
 
     internal static unsafe AFX_MSGMAP* GetDelayMessageBoxMessageMap(CDelayMessageBox2* @this)
@@ -2834,18 +2836,18 @@ internal static int initCount;
     internal static unsafe int DelayMessageBoxOnCreate(CDelayMessageBox2* @this, tagCREATESTRUCTA* lpCreateStruct)
     {
         AfxUnhookWindowCreate();
-        return aet((CWnd*)@this);
+        return CWndDefault((CWnd*)@this);
     }
 
     /// <summary>
     /// Starts a timer on this window with id 100 that fires every 1000 ms. Any KillTimer for it
-    /// must pass the same window handle and id. The pointer returned by aes is checked for null
-    /// before aer is called with it.
+    /// must pass the same window handle and id. The pointer returned by CWndGetDlgItem is checked
+    /// for null before aer is called with it.
     /// </summary>
     internal static unsafe int DelayMessageBoxOnInitDialog(CDelayMessageBox2* @this, uint wParam, int lParam)
     {
-        var result = aet((CWnd*)@this);
-        var ptr = aes((CWnd*)@this, 2);
+        var result = CWndDefault((CWnd*)@this);
+        var ptr = CWndGetDlgItem((CWnd*)@this, 2);
         if (0 != (nint)ptr)
         {
             aer(ptr, 0);
@@ -2861,7 +2863,8 @@ internal static int initCount;
     /// While the int at offset 84 is positive, WM_COMMAND (273) messages with notification code 0
     /// in the high word of wParam are swallowed and answered with 0. That covers button clicks and
     /// the OK and Cancel commands sent for Enter and Esc, so the box cannot be dismissed yet.
-    /// Accelerator commands (code 1), control notifications and all other messages pass on to aen.
+    /// Accelerator commands (code 1), control notifications and all other messages pass on to
+    /// CWndWindowProc.
     /// </summary>
     internal static unsafe int DelayMessageBoxWindowProc(CDelayMessageBox2* @this, uint message, uint wParam, int lParam)
     {
@@ -2870,7 +2873,7 @@ internal static int initCount;
             return 0;
         }
 
-        return aen((CWnd*)@this, message, wParam, lParam);
+        return CWndWindowProc((CWnd*)@this, message, wParam, lParam);
     }
 
     /// <summary>
@@ -2917,12 +2920,12 @@ internal static int initCount;
     /// </summary>
     internal static unsafe int CreateDialogFromTemplate(CDialog* @this, uint nIDTemplate, CWnd* pParentWnd)
     {
-        return um(@this, (sbyte*)(ushort)nIDTemplate, pParentWnd);
+        return CDialogCreate(@this, (sbyte*)(ushort)nIDTemplate, pParentWnd);
     }
 
     internal static unsafe int ShowMessageBox(CWnd* @this, sbyte* lpszText, sbyte* lpszCaption, uint nType)
     {
-        return afo(@this, lpszText, lpszCaption, nType);
+        return CWndMessageBox(@this, lpszText, lpszCaption, nType);
     }
 
     internal static unsafe CRuntimeClass* GetRegistrationMethodBaseClass()
@@ -2931,12 +2934,13 @@ internal static int initCount;
     }
 
     /// <summary>
-    /// Always returns 1. The string at offset 120 is passed through abz to aeq.
+    /// Always returns 1. The string at offset 120 is passed through GetStringPointer to
+    /// CWndSetWindowText.
     /// </summary>
     internal static unsafe int RegistrationMethodOnInitDialog(GetRegistrationMethod* @this)
     {
-        afm((CDialog*)@this);
-        aeq((CWnd*)@this, abz((Interop.AtlStringBuffer*)((nint)@this + 120)));
+        CDialogOnInitDialog((CDialog*)@this);
+        CWndSetWindowText((CWnd*)@this, GetStringPointer((Interop.AtlStringBuffer*)((nint)@this + 120)));
         aep((CWnd*)((nint)@this + 124));
         // A null rectangle with 1 repaints the whole client area and erases its background first.
         InvalidateRect((HWND__*)(*(int*)((nint)@this + 32)), null, 1);
@@ -2986,11 +2990,11 @@ internal static int initCount;
     }
 
     /// <summary>
-    /// Returns 1 whatever ahn reports.
+    /// Returns 1 whatever CDHtmlDialogOnInitDialog reports.
     /// </summary>
     internal static unsafe int BrowserOnInitDialog(CMyBrowser* @this)
     {
-        ahn((CDHtmlDialog*)@this);
+        CDHtmlDialogOnInitDialog((CDHtmlDialog*)@this);
         return 1;
     }
 
@@ -3199,8 +3203,8 @@ internal static int initCount;
     /// <summary>
     /// Creates a reference-counted holder for a copy of s. The 12-byte data block holds the BSTR at
     /// offset 0, a second pointer at offset 4 and the reference count at offset 8. The second
-    /// pointer is released through ach when the count reaches zero. The count starts at 1, for this
-    /// handle.
+    /// pointer is released through DeleteArray when the count reaches zero. The count starts at 1,
+    /// for this handle.
     /// </summary>
     internal static unsafe BstrHandle* BstrConstruct(BstrHandle* __that, char* s)
     {
@@ -3383,7 +3387,7 @@ internal static int initCount;
             var num3 = *(int*)((nint)__that + 4);
             if (num3 != 0)
             {
-                ach((void*)num3);
+                DeleteArray((void*)num3);
             }
 
             delete(__that);
