@@ -2228,47 +2228,17 @@ internal static int initCount;
     [return: MarshalAs(UnmanagedType.U1)]
     internal static bool IsSafeForManagedCode()
     {
-        int num;
         if (__native_dllmain_reason == uint.MaxValue)
         {
-            num = 0;
-        }
-        else
-        {
-            num = 1;
+            return true;
         }
 
-        if ((byte)num == 0)
+        if (__native_vcclrit_reason != uint.MaxValue)
         {
             return true;
         }
 
-        int num2;
-        if (__native_vcclrit_reason == uint.MaxValue)
-        {
-            num2 = 0;
-        }
-        else
-        {
-            num2 = 1;
-        }
-
-        if ((byte)num2 != 0)
-        {
-            return true;
-        }
-
-        int num3;
-        if ((byte)((__native_dllmain_reason == 1) ? 1 : 0) == 0 && (byte)((__native_dllmain_reason == 0) ? 1 : 0) == 0)
-        {
-            num3 = 1;
-        }
-        else
-        {
-            num3 = 0;
-        }
-
-        return (byte)num3 != 0;
+        return __native_dllmain_reason != 1 && __native_dllmain_reason != 0;
     }
 
     /// <summary>
@@ -2283,17 +2253,7 @@ internal static int initCount;
     [return: MarshalAs(UnmanagedType.U1)]
     internal static bool ShouldRunNativeInitialization()
     {
-        int num;
-        if ((HasPerProcess() && !initializedPerProcess) || (HasNative() && !initializedNative && __native_startup_state == __enative_startup_state.__uninitialized))
-        {
-            num = 1;
-        }
-        else
-        {
-            num = 0;
-        }
-
-        return (byte)num != 0;
+        return (HasPerProcess() && !initializedPerProcess) || (HasNative() && !initializedNative && __native_startup_state == __enative_startup_state.__uninitialized);
     }
 
     internal static void ResetIsRunning()
@@ -2534,17 +2494,7 @@ internal static int initCount;
     [return: MarshalAs(UnmanagedType.U1)]
     internal static bool HasLock()
     {
-        int num;
-        if (GetLockObject() == null)
-        {
-            num = 0;
-        }
-        else
-        {
-            num = 1;
-        }
-
-        return (byte)num != 0;
+        return GetLockObject() != null;
     }
 
     /// <summary>
@@ -2624,9 +2574,8 @@ internal static int initCount;
     [DebuggerStepThrough]
     internal static unsafe int _initatexit_m()
     {
-        var flag = true;
         var result = 0;
-        if (InitializeLock() == flag)
+        if (InitializeLock())
         {
             var intPtr = Marshal.AllocHGlobal(128);
             __onexitbegin_m = (delegate*<void>*)_encode_pointer((void*)(nint)intPtr);
@@ -2644,8 +2593,7 @@ internal static int initCount;
     [DebuggerStepThrough]
     internal static unsafe int _initatexit_app_domain()
     {
-        var flag = true;
-        if (InitializeLock() == flag)
+        if (InitializeLock())
         {
             var intPtr = Marshal.AllocHGlobal(128);
             __onexitbegin_app_domain = (delegate*<void>*)_encode_pointer((void*)(nint)intPtr);
@@ -3009,33 +2957,33 @@ internal static int initCount;
     {
         // The product is formed in long so that lengths above 536,870,911 bytes are caught instead
         // of wrapping. Such lengths raise -2147467259 (E_FAIL) through ThrowHResult.
-        var num = (long)nSrcLen * 4L;
-        if (num > 2147483647L)
+        var product = (long)nSrcLen * 4L;
+        if (product > int.MaxValue)
         {
             ThrowHResult(-2147467259);
         }
 
-        var num2 = (int)(num / 3L);
+        var length = (int)(product / 3L);
         if ((dwFlags & 1u) == 0)
         {
             // Adds nSrcLen % 3, written as a subtraction; for 10 bytes that is 10 - 9 = 1.
-            num2 = nSrcLen - (nSrcLen / 3 * 3) + num2;
+            length = nSrcLen - (nSrcLen / 3 * 3) + length;
         }
 
-        // num4 is one more than the number of full 76-character lines, so it is never 0. Output
-        // that fills lines exactly still gets one extra line ending: 57 bytes give 76 characters,
-        // num3 = 1 and num4 = 2, so 80 is returned.
-        var num3 = num2 / 76;
-        var num4 = num3 + 1;
-        var num5 = num2 - (num3 * 76);
+        // lineCount is one more than the number of full 76-character lines, so it is never 0.
+        // Output that fills lines exactly still gets one extra line ending: 57 bytes give 76
+        // characters, fullLines = 1 and lineCount = 2, so 80 is returned.
+        var fullLines = length / 76;
+        var lineCount = fullLines + 1;
+        var lastLineLength = length - (fullLines * 76);
         // Only the characters in the last, partial line are rounded up to a multiple of 4. A
         // remainder of 14 becomes 16, and a remainder of 13 becomes 16 as well.
-        if (num5 != 0)
+        if (lastLineLength != 0)
         {
-            var remainder = num5 % 4;
+            var remainder = lastLineLength % 4;
             if (remainder != 0)
             {
-                num2 = 4 - remainder + num2;
+                length = 4 - remainder + length;
             }
         }
 
@@ -3043,10 +2991,10 @@ internal static int initCount;
         {
             // Two characters per line are added after the rounding, so the line endings themselves
             // are never rounded.
-            num2 = num4 * 2 + num2;
+            length = lineCount * 2 + length;
         }
 
-        return num2;
+        return length;
     }
 
     /// <summary>
@@ -3080,17 +3028,7 @@ internal static int initCount;
             return 62;
         }
 
-        int result;
-        if (ch != 47u)
-        {
-            result = -1;
-        }
-        else
-        {
-            result = 63;
-        }
-
-        return result;
+        return ch == 47u ? 63 : -1;
     }
 
     /// <summary>
@@ -3432,17 +3370,7 @@ internal static int initCount;
     [return: MarshalAs(UnmanagedType.U1)]
     internal static unsafe bool HasNodeInterface(NodeWrapper* __that)
     {
-        int num;
-        if (*(int*)__that == 0)
-        {
-            num = 0;
-        }
-        else
-        {
-            num = 1;
-        }
-
-        return (byte)num != 0;
+        return *(int*)__that != 0;
     }
 
     /// <summary>
@@ -3462,17 +3390,7 @@ internal static int initCount;
     [return: MarshalAs(UnmanagedType.U1)]
     internal static unsafe bool HasNodeListInterface(NodeListWrapper* __that)
     {
-        int num;
-        if (*(int*)__that == 0)
-        {
-            num = 0;
-        }
-        else
-        {
-            num = 1;
-        }
-
-        return (byte)num != 0;
+        return *(int*)__that != 0;
     }
 
     /// <summary>
@@ -3512,17 +3430,7 @@ internal static int initCount;
     [return: MarshalAs(UnmanagedType.U1)]
     internal static unsafe bool HasElementInterface(ElementWrapper* __that)
     {
-        int num;
-        if (*(int*)__that == 0)
-        {
-            num = 0;
-        }
-        else
-        {
-            num = 1;
-        }
-
-        return (byte)num != 0;
+        return *(int*)__that != 0;
     }
 
     /// <summary>
@@ -3600,19 +3508,19 @@ internal static int initCount;
     /// </summary>
     internal static unsafe int CompareBstrData(BstrHandle.Data_t* s1, BstrHandle.Data_t* str)
     {
-        var num = SysStringLen((char*)(*(int*)s1));
-        var num2 = SysStringLen((char*)(*(int*)str));
-        var num3 = num;
-        if (num > num2)
+        var length1 = SysStringLen((char*)(*(int*)s1));
+        var length2 = SysStringLen((char*)(*(int*)str));
+        var remaining = length1;
+        if (length1 > length2)
         {
-            num3 = num2;
+            remaining = length2;
         }
 
         var ptr = (ushort*)(*(int*)s1);
         var ptr2 = (ushort*)(*(int*)str);
-        while (num3 > 0)
+        while (remaining > 0)
         {
-            num3--;
+            remaining--;
             var ush = *ptr;
             var ush2 = *ptr2;
             ptr2++;
@@ -3625,44 +3533,18 @@ internal static int initCount;
             }
         }
 
-        int num4;
-        if (num < num2)
+        if (length1 < length2)
         {
-            num4 = -1;
-        }
-        else
-        {
-            int num5;
-            if (num != num2)
-            {
-                num5 = 1;
-            }
-            else
-            {
-                num5 = 0;
-            }
-
-            num4 = num5;
+            return -1;
         }
 
-        return num4;
+        return length1 != length2 ? 1 : 0;
     }
 
     [return: MarshalAs(UnmanagedType.U1)]
     internal static unsafe bool BstrEquals(BstrHandle* __that, BstrHandle* str)
     {
-        int num;
-        // True only when BstrCompare returns 0.
-        if (BstrCompare(__that, str) == 0)
-        {
-            num = 1;
-        }
-        else
-        {
-            num = 0;
-        }
-
-        return (byte)num != 0;
+        return BstrCompare(__that, str) == 0;
     }
 
     /// <summary>
