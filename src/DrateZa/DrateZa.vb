@@ -288,14 +288,11 @@ StartQBConnErrHandler:
                         pBar.Step = 1
                     End If
 
-                    For Each element As DrateZa.transaction In txnDiscrepancyList
+                    For Each tr As DrateZa.transaction In txnDiscrepancyList
 
                         Dim strQueryRs As String
                         Dim txnInfo As DrateZa.txnInfo
                         Dim strTxnType As String
-                        Dim tr As transaction
-
-                        tr = element
 
                         counter = counter + 1
                         statusLabel.Text = "Updating transaction " & CType(counter, String) & " of  " & CType(max, String)
@@ -421,14 +418,11 @@ StartQBConnErrHandler:
                         pBar.Step = 1
                     End If
 
-                    For Each element As DrateZa.transaction In txnDiscrepancyList
+                    For Each tr As DrateZa.transaction In txnDiscrepancyList
 
                         Dim txnInfo As DrateZa.txnInfo
                         Dim strQueryRs As String
                         Dim strTxnType As String
-                        Dim tr As transaction
-
-                        tr = element
 
                         counter = counter + 1
                         statusLabel.Text = "Updating transaction " & CType(counter, String) & " of  " & CType(max, String)
@@ -733,10 +727,8 @@ StartQBConnErrHandler:
         Dim lb As ListBox = New ListBox()
         If dList.Count > 0 Then
             Dim counter As Integer = 0
-            For Each element As DrateZa.transaction In dList
-                Dim tr As DrateZa.transaction
+            For Each tr As DrateZa.transaction In dList
                 Dim trInfo As String
-                tr = element
                 trInfo = tr.txnType & vbTab & tr.txnDate.ToString("dd/MM/yyyy") & vbTab & tr.refNum
                 If bDemo And counter > 0 Then
                     trInfo = "Transaction info only available in registered version"
@@ -780,18 +772,12 @@ StartQBConnErrHandler:
 
         BuildDiscrepancyList = True
 
-        Dim txnInList1 As transaction
-        Dim txnInList2 As transaction
-
         ' First, parse the time sorted list
 
-        For Each element As transaction In list1
+        For Each txnInList1 As transaction In list1
 
-            txnInList1 = element
             If list2.Contains(txnInList1.txnID) Then
-                Dim x As Object = list2.Item(txnInList1.txnID)
-                Dim y As DrateZa.transaction
-                y = x
+                Dim y As DrateZa.transaction = list2.Item(txnInList1.txnID)
 
                 ' Exact Double comparison, so any difference at all marks the transaction.
                 If txnInList1.openBalance <> y.openBalance Then
@@ -803,13 +789,10 @@ StartQBConnErrHandler:
 
         Next
 
-        For Each element As transaction In list2
+        For Each txnInList2 As transaction In list2
 
-            txnInList2 = element
             If list1.Contains(txnInList2.txnID) Then
-                Dim x As Object = list1.Item(txnInList2.txnID)
-                Dim y As DrateZa.transaction
-                y = x
+                Dim y As DrateZa.transaction = list1.Item(txnInList2.txnID)
 
                 ' The Contains check prevents a duplicate-key error, because the first pass
                 ' already added every shared ID whose balances differ.
@@ -835,7 +818,7 @@ StartQBConnErrHandler:
         'discount.
 
 
-        Dim Bool As Boolean = True
+        Dim bResult As Boolean = True
         Dim strResponse As String
 
         ' Writes the TxnType of the TransactionRet into t, which is passed ByRef. Returns False
@@ -856,14 +839,14 @@ StartQBConnErrHandler:
                 typeNode = transactionRetNode.selectSingleNode("TxnType")
                 If Not (typeNode Is Nothing) Then
                     t.txnType = typeNode.text
-                Else : Bool = False
+                Else : bResult = False
                 End If
                 transactionRetNode = TransactionRetList.nextNode()
             End While
-        Else : Bool = False
+        Else : bResult = False
         End If
 
-        Return Bool
+        Return bResult
 
     End Function
 
@@ -1057,7 +1040,7 @@ StartQBConnErrHandler:
         Dim xmlNodeChild As MSXML2.IXMLDOMNode
         Dim qbxmlroot As MSXML2.IXMLDOMNode
         Dim qbxmlQueryMsg As MSXML2.IXMLDOMNode
-        Dim xmldoc As MSXML2.DOMDocument = New MSXML2.DOMDocument
+        Dim xmldoc As MSXML2.DOMDocument
         xmldoc = CreateObject("MSXML2.DOMDocument")
 
         qbxmlroot = xmldoc.createElement("QBXML")
@@ -1113,7 +1096,7 @@ StartQBConnErrHandler:
         Dim xmlNodeChild As MSXML2.IXMLDOMNode
         Dim qbxmlroot As MSXML2.IXMLDOMNode
         Dim qbxmlQueryMsg As MSXML2.IXMLDOMNode
-        Dim xmldoc As MSXML2.DOMDocument = New MSXML2.DOMDocument
+        Dim xmldoc As MSXML2.DOMDocument
         xmldoc = CreateObject("MSXML2.DOMDocument")
 
         qbxmlroot = xmldoc.createElement("QBXML")
@@ -1180,7 +1163,7 @@ StartQBConnErrHandler:
         Dim xmlNodeQB As MSXML2.IXMLDOMNode
 
 
-        Dim xmldoc As MSXML2.DOMDocument = New MSXML2.DOMDocument
+        Dim xmldoc As MSXML2.DOMDocument
         xmldoc = CreateObject("MSXML2.DOMDocument")
 
         xmlRoot = xmldoc.createElement("QBXML")
@@ -1371,7 +1354,7 @@ GeneralDetailReportErrHandler:
         Dim qbxmlQueryType As MSXML2.IXMLDOMNode
         Dim xmlNodeAttribute As MSXML2.IXMLDOMAttribute
 
-        Dim xmldoc As MSXML2.DOMDocument = New MSXML2.DOMDocument
+        Dim xmldoc As MSXML2.DOMDocument
         xmldoc = CreateObject("MSXML2.DOMDocument")
 
         Dim qbxmlroot As MSXML2.IXMLDOMNode = xmldoc.createElement("QBXML")
@@ -1458,7 +1441,7 @@ GeneralDetailReportErrHandler:
         Dim qbxmlTxnID As MSXML2.IXMLDOMNode
         Dim xmlNodeAttribute As MSXML2.IXMLDOMAttribute
 
-        Dim xmldoc As New MSXML2.DOMDocument
+        Dim xmldoc As MSXML2.DOMDocument
         xmldoc = CreateObject("MSXML2.DOMDocument")
 
         qbxmlroot = xmldoc.createElement("QBXML")
@@ -1510,7 +1493,7 @@ GetTxnNoErrHandler:
         Dim qbxmlQueryMsg As MSXML2.IXMLDOMNode
         Dim xmlnodeQBType As MSXML2.IXMLDOMNode
 
-        Dim xmldoc As MSXML2.DOMDocument = New MSXML2.DOMDocument
+        Dim xmldoc As MSXML2.DOMDocument
         xmldoc = CreateObject("MSXML2.DOMDocument")
 
         qbxmlroot = xmldoc.createElement("QBXML")
@@ -1570,7 +1553,7 @@ GetTxnNoErrHandler:
         Dim qbxmlQueryMsg As MSXML2.IXMLDOMNode
         Dim qbxmlQueryType As MSXML2.IXMLDOMNode
         Dim xmlNodeAttribute As MSXML2.IXMLDOMAttribute
-        Dim xmldoc As New MSXML2.DOMDocument
+        Dim xmldoc As MSXML2.DOMDocument
         xmldoc = CreateObject("MSXML2.DOMDocument")
 
         qbxmlroot = xmldoc.createElement("QBXML")
@@ -1610,8 +1593,7 @@ GetTxnNoErrHandler:
             ' The Mod response carries the record's new EditSequence. Storing it in trans, which
             ' is passed ByRef, lets the next Mod on the same transaction go through. A Mod sent
             ' with the sequence from before a successful change gets a non-zero status.
-            Dim x As String = GetNewEditSequence(strResponse, txnType & "Ret")
-            trans.editSeq = x
+            trans.editSeq = GetNewEditSequence(strResponse, txnType & "Ret")
             ChangeTxnDate = True
         Else : ChangeTxnDate = False
         End If
@@ -1688,7 +1670,6 @@ GetTxnNoErrHandler:
         Dim trans As txnInfo
         Dim errorMsg As String
         Dim newList As New Collection
-        Dim tempVar As txnInfo
 
         ' For Each over a Collection hands out copies of the txnInfo structures, so the edit
         ' sequence written into trans would not reach the stored item. The list is rebuilt from
@@ -1711,8 +1692,7 @@ GetTxnNoErrHandler:
         txnList.Clear()
 
         For Each element As DrateZa.txnInfo In newList
-            tempVar = element
-            txnList.Add(tempVar, tempVar.txnID)
+            txnList.Add(element, element.txnID)
         Next
 
         newList = Nothing
