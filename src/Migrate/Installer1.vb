@@ -93,7 +93,7 @@ Public Class Installer1
                     Dim registrationDoc As New DOMDocument40
                     Dim tempDoc As DOMDocument40
                     Dim xsl As String
-                    Dim tempDoc2 As DOMDocument40
+                    Dim xslDoc As DOMDocument40
                     Dim regFilePath, sTemp As String
 
                     ' The file keeps a .dat extension, but its content is XML.
@@ -211,17 +211,17 @@ Public Class Installer1
                             "    </xsl:template>" & _
                             "</xsl:stylesheet>"
 
-                    tempDoc2 = New DOMDocument40
+                    xslDoc = New DOMDocument40
                     ' This is an identity stylesheet that copies every attribute and node
                     ' unchanged. Its only effect is indent="yes", so the saved file is
                     ' pretty-printed.
-                    tempDoc2.loadXML(xsl)
+                    xslDoc.loadXML(xsl)
 
                     tempDoc = New DOMDocument40
                     ' Setting the encoding only works because the transform output's first child
                     ' is the XML declaration, which carries an encoding pseudo-attribute. MSXML's
                     ' save writes the file in whatever encoding that declaration names.
-                    registrationDoc.transformNodeToObject(tempDoc2, tempDoc)
+                    registrationDoc.transformNodeToObject(xslDoc, tempDoc)
 
                     'we have to make sure this is encoded as UTF-8
                     'unlike VB 6, VB.NET saves as UTF-16, which encodes everything as 00 00 00
